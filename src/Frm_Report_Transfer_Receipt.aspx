@@ -7,6 +7,7 @@
     <style type="text/css">
         body { font-family: Tahoma, Arial, sans-serif; font-size: 13px; }
         .filters td { padding: 3px 6px; }
+        select.aspNetDisabled { pointer-events: none; color: #888; background: #eee; }
         .popup { position: fixed; top: 60px; left: 50%; margin-left: -330px; width: 640px; padding: 10px; background: #fff; border: 2px solid #336; box-shadow: 0 0 0 2000px rgba(0,0,0,0.3); z-index: 100; }
     </style>
     <script type="text/javascript">
