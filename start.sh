@@ -8,12 +8,15 @@ cd "$(dirname "$0")"
 ROOT=$PWD
 RUN=$ROOT/.run
 stop() {
-    for p in fastcgi nginx mariadb; do
-        [ -f "$RUN/$p.pid" ] && kill "$(cat "$RUN/$p.pid")" 2>/dev/null || true
+    for p in "$@"; do
+        [ -f "$RUN/$p.pid" ] || continue
+        pid=$(cat "$RUN/$p.pid")
+        kill "$pid" 2>/dev/null || true
+        while kill -0 "$pid" 2>/dev/null; do sleep 0.2; done
         rm -f "$RUN/$p.pid"
     done
 }
-if [ "$1" = stop ]; then stop; exit 0; fi
+if [ "$1" = stop ]; then stop fastcgi nginx mariadb; exit 0; fi
 
 missing=""
 for p in mariadb-server mono-devel mono-fastcgi-server4 nginx-light; do
@@ -41,8 +44,7 @@ fi
 dotnet build src/App.vbproj -nologo -v q
 
 # Mono's FastCGI server, and nginx in front of it
-stop_web() { for p in fastcgi nginx; do [ -f "$RUN/$p.pid" ] && kill "$(cat "$RUN/$p.pid")" 2>/dev/null || true; done; }
-stop_web
+stop fastcgi nginx
 fastcgi-mono-server4 --applications=/:"$ROOT/src" --socket=tcp:127.0.0.1:9000 >"$RUN/fastcgi.log" 2>&1 &
 echo $! >"$RUN/fastcgi.pid"
 cat >"$RUN/nginx.conf" <<CONF
