@@ -4,7 +4,7 @@ Imports MySql.Data.MySqlClient
 Namespace InventoryReportClass
     Public Class ClsSql
         'Run a query; Params holds name, value, name, value ...
-        Public Function GetTable(ByVal Conn As MySqlConnection, ByVal Sql As String, ByVal ParamArray Params() As Object) As DataTable
+        Friend Function GetTable(ByVal Conn As MySqlConnection, ByVal Sql As String, ByVal ParamArray Params() As Object) As DataTable
             Dim dt As New DataTable
             Using Cmd As New MySqlCommand(Sql, Conn)
                 For i As Integer = 0 To Params.Length - 2 Step 2
@@ -17,7 +17,7 @@ Namespace InventoryReportClass
             Return dt
         End Function
 
-        Function GetValue(ByVal Conn As MySqlConnection, ByVal Sql As String, ByVal ParamArray Params() As Object) As Object
+        Private Function GetValue(ByVal Conn As MySqlConnection, ByVal Sql As String, ByVal ParamArray Params() As Object) As Object
             Dim dt As DataTable = GetTable(Conn, Sql, Params)
             If dt.Rows.Count = 0 Then
                 Return DBNull.Value

@@ -21,10 +21,10 @@ Namespace InventoryReportClass
             AddReduce = 6
         End Enum
 
-        Dim ClsSql As New ClsSql()
+        Private ClsSql As New ClsSql()
 
         'Columns of the show all table for each report
-        Function ShowColumns(ByVal ReportDoc As Report_Document) As String()
+        Private Function ShowColumns(ByVal ReportDoc As Report_Document) As String()
             Select Case ReportDoc
                 Case Report_Document.TransferOut, Report_Document.TransferIn
                     Return {"DocumentDate", "DocumentNumber", "Location", "ToLocation", "MaterialCode", "MaterialName", "UnitName", "Amount", "LastCost", "TotalLastCost"}
@@ -36,7 +36,7 @@ Namespace InventoryReportClass
         End Function
 
         'Field that the report groups by
-        Function GroupField(ByVal ReportBy As Report_By_Type, ByVal ReportDoc As Report_Document) As String
+        Private Function GroupField(ByVal ReportBy As Report_By_Type, ByVal ReportDoc As Report_Document) As String
             Select Case ReportBy
                 Case Report_By_Type.Vendor
                     Return "VendorName"
@@ -120,7 +120,7 @@ Namespace InventoryReportClass
         Private ReadOnly SumColumns As String() = {"Amount", "TotalPrice", "Discount", "NetPrice", "TotalLastCost"}
 
         'Lines in groups, each followed by its Total and a blank row, then the Grand Total
-        Function MakeShowAll(ByVal Lines As DataTable, ByVal GroupBy As String, ByVal Columns As String()) As DataTable
+        Private Function MakeShowAll(ByVal Lines As DataTable, ByVal GroupBy As String, ByVal Columns As String()) As DataTable
             Dim Show As New DataTable
             For Each Name As String In Columns
                 Show.Columns.Add(Name, Lines.Columns(Name).DataType)
@@ -154,7 +154,7 @@ Namespace InventoryReportClass
         End Function
 
         'One row per value of the group field, then the Grand Total
-        Function MakeSummary(ByVal Lines As DataTable, ByVal GroupBy As String) As DataTable
+        Private Function MakeSummary(ByVal Lines As DataTable, ByVal GroupBy As String) As DataTable
             Dim Show As New DataTable
             Show.Columns.Add(GroupBy, GetType(String))
             For Each Name As String In SumColumns
@@ -176,7 +176,7 @@ Namespace InventoryReportClass
             Return Show
         End Function
 
-        Function NewTotalRow(ByVal Show As DataTable, ByVal NameColumn As String, ByVal Name As Object) As DataRow
+        Private Function NewTotalRow(ByVal Show As DataTable, ByVal NameColumn As String, ByVal Name As Object) As DataRow
             Dim dr As DataRow = Show.NewRow()
             dr(NameColumn) = Name
             For Each Column As String In SumColumns
@@ -187,7 +187,7 @@ Namespace InventoryReportClass
             Return dr
         End Function
 
-        Sub AddToTotal(ByVal GroupTotal As DataRow, ByVal GrandTotal As DataRow, ByVal Line As DataRow)
+        Private Sub AddToTotal(ByVal GroupTotal As DataRow, ByVal GrandTotal As DataRow, ByVal Line As DataRow)
             For Each Column As String In SumColumns
                 If GroupTotal.Table.Columns.Contains(Column) Then
                     GroupTotal(Column) += Line(Column)
