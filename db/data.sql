@@ -8,7 +8,7 @@ INSERT INTO Materials VALUES (1, 1, 1, 'M001', 'Pork', 'kg'), (2, 1, 1, 'M002', 
     (4, 1, 3, 'D001', 'Cola', 'bottle'), (5, 1, 3, 'D002', 'Water', 'bottle');
 INSERT INTO VendorGroup VALUES (1, 1, 'Fresh Market'), (2, 1, 'Drink Supplier');
 INSERT INTO Vendors VALUES (1, 1, 1, 'V001', 'Farm Fresh'), (2, 1, 1, 'V002', 'Green Valley'), (3, 1, 1, 'V003', 'Sunny Farm'),
-    (4, 1, 2, 'V010', 'Cool Drinks'), (5, 1, 2, 'V011', 'Aqua Pure'), (6, 1, 2, 'V012', 'Fizz Trading');
+    (4, 1, 2, 'V010', 'Cool Drinks'), (5, 1, 2, 'V011', 'Aqua Pure'), (6, 1, 2, 'V012', 'Jo''s Fizz');
 INSERT INTO DocumentType VALUES (1, 'Transfer Bill', 0), (2, 'Receive Transfer', 0), (3, 'Send Back', 0), (4, 'Transfer Out', 0),
     (5, 'Transfer In', 0), (6, 'Adjust Add', 1), (7, 'Adjust Reduce', 1);
 INSERT INTO Document VALUES

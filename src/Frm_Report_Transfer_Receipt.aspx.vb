@@ -132,7 +132,7 @@ Public Class Reports_Frm_Report_Transfer_Receipt
             ClsFunc.AddDataTableIntoCbo(dt, DdlvendorGroup1, "VendorGroupName", "VendorGroupId", 0, True, 0)
 
         Catch ex As Exception
-            ScriptManager.RegisterStartupScript(Me, GetType(String), "Test", "<script>alert ('" & ex.Message.Replace("'", "\'") & "')</script>", True)
+            ScriptManager.RegisterStartupScript(Me, GetType(String), "Test", "<script>alert ('" & ex.Message.Replace("'", "\'") & "')</script>", False)
         End Try
         Return dt
     End Function
@@ -354,7 +354,7 @@ Public Class Reports_Frm_Report_Transfer_Receipt
                 Case 6
                     DocType = ClsSql.SearchDocumentTypeIDAddReduce(Defaultconn)
                     If DocType = "" Then
-                        ScriptManager.RegisterStartupScript(Me, GetType(String), "Test", "<script>alert ('ไม่พบเอกสารการปรับเพิ่มปรับลดสินค้า')</script>", True)
+                        ScriptManager.RegisterStartupScript(Me, GetType(String), "Test", "<script>alert ('ไม่พบเอกสารการปรับเพิ่มปรับลดสินค้า')</script>", False)
                     Else
                         Call PrepareShowData(CBool(LblSelectBtnShowAllORShowSum.Text))
                     End If
@@ -702,6 +702,16 @@ Public Class Reports_Frm_Report_Transfer_Receipt
                             Me.DDlToProLevel.Visible = True
                             Me.LblToProLevel.Visible = True
                         End If
+                    Case 6 'Show all หลักสำหรับ รายละเอียดปรับเพิ่ม-ปรับลด
+                        Me.DDlToProLevel.Visible = False
+                        Me.LblToProLevel.Visible = False
+                        BtnShowSum.Enabled = False
+                        'ปิดปุ่ม Btn ผู้ขาย
+                        Me.BtnShowVendor.Enabled = False
+                        Me.DDlVendorGroup.Enabled = False
+                        Me.DdlVendor.Enabled = False
+                        Me.lblVendor1.Enabled = True
+                        Me.lblVendorGroup1.Enabled = True
                 End Select
         End Select
     End Sub
@@ -903,7 +913,8 @@ Public Class Reports_Frm_Report_Transfer_Receipt
             Case 6
                 Select_Doc = ClsSql.SearchDocumentTypeIDAddReduce(Defaultconn)
                 If Select_Doc = "" Then
-                    ScriptManager.RegisterStartupScript(Me, GetType(String), "Test", "<script>alert ('ไม่พบเอกสารการปรับเพิ่มปรับลดสินค้า')</script>", True)
+                    ScriptManager.RegisterStartupScript(Me, GetType(String), "Test", "<script>alert ('ไม่พบเอกสารการปรับเพิ่มปรับลดสินค้า')</script>", False)
+                    BtnShowData.Enabled = True
                     Exit Sub
                 Else
                     Call PrepareShowData(CBool(LblSelectBtnShowAllORShowSum.Text)) 'btn show all
@@ -980,7 +991,7 @@ Public Class Reports_Frm_Report_Transfer_Receipt
     End Function
 
     Function ScriptGrViewClick(ByVal VendorID As String, ByVal vendorName As String, ByVal GroupID As String) As String
-        Dim Js As String = " document.getElementById('" & Me.TxtVendorId.ClientID & "').value=('" & VendorID & "'); document.getElementById('" & Me.TxtVendorName.ClientID & "').value=('" & vendorName & "');"
+        Dim Js As String = " document.getElementById('" & Me.TxtVendorId.ClientID & "').value=('" & HttpUtility.JavaScriptStringEncode(VendorID) & "'); document.getElementById('" & Me.TxtVendorName.ClientID & "').value=('" & HttpUtility.JavaScriptStringEncode(vendorName) & "');"
         Return Js
     End Function
 

@@ -50,7 +50,7 @@ Public Class PageTests
         Page.Post("DDLDeptMaterial", "", "DDLDeptMaterial", "2")
         Assert.Equal({"-- All --", "Cabbage"}, Page.Options("DDlMaterial"))
         Page.Post("DDlVendorGroup", "", "DDlVendorGroup", "2")
-        Assert.Equal({"-- All --", "Aqua Pure", "Cool Drinks", "Fizz Trading"}, Page.Options("DdlVendor"))
+        Assert.Equal({"-- All --", "Aqua Pure", "Cool Drinks", "Jo's Fizz"}, Page.Options("DdlVendor"))
     End Sub
 
     <Fact>
@@ -93,8 +93,9 @@ Public Class PageTests
         Assert.DoesNotContain("display:none", If(PageClient.Attr(Page.Tag("Pnl2"), "style"), ""))
         Page.Click("BtnSearch", "RdoSelect", "0", "DdlSearchBy", "0", "DdlOrderBy", "0", "TxtSearch", "V01")
         Assert.Matches(">V010<(.|\n)*>V011<(.|\n)*>V012<", Page.Html)
+        Assert.Contains("value=(&#39;Jo\u0027s Fizz&#39;);", Page.Html)
         Page.Click("BtnSearch", "DdlOrderBy", "1")
-        Assert.Matches(">Aqua Pure<(.|\n)*>Cool Drinks<(.|\n)*>Fizz Trading<", Page.Html)
+        Assert.Matches(">Aqua Pure<(.|\n)*>Cool Drinks<(.|\n)*>Jo&#39;s Fizz<", Page.Html)
         Page.Click("BtnSearch", "RdoSelect", "1", "DdlSearchBy", "1", "DdlvendorGroup1", "1", "TxtSearch", "Farm")
         Assert.Matches(">Farm Fresh<(.|\n)*>Sunny Farm<", Page.Html)
         Assert.DoesNotContain("Cool Drinks<", Page.Html.Substring(Page.Html.IndexOf("GrviewVendor")))
