@@ -104,7 +104,6 @@ Public Class Reports_Frm_Report_Transfer_Receipt
     Dim Defaultconn As New MySqlConnection
     Dim ClsSql As New ClsSql()
     Dim ClsFunc As New ClsFunction
-    Dim n As Integer = 0
     Dim XMLProfile As AMS.Profile.Xml
     Private Const REPORTRECIVE As String = "ReportRecive"
     Private Const CONFIGTAYWINFILE As String = "Language.xml"
@@ -119,7 +118,7 @@ Public Class Reports_Frm_Report_Transfer_Receipt
     Dim StatusName As String() = {"-- All --", "Approve", "Save", "Al Ready Receive"}
     Dim StatusValue As String() = {"1,2,3,4", "2", "1", "3,4"}
     Function AddVendorGroup() As DataTable
-        Dim dt As New DataTable
+        Dim dt As DataTable
         dt = ClsSql.SearchVendorGroup(Defaultconn, GlShopID)
         Try
             If dt.Rows.Count > 0 Then
@@ -138,7 +137,7 @@ Public Class Reports_Frm_Report_Transfer_Receipt
     End Function
 
     Sub AddVendor(Optional ByVal Select_Id As Integer = -1)
-        Dim Dt As New DataTable
+        Dim Dt As DataTable
 
         If Select_Id = -1 Then
             Dt = ClsSql.SearchVendor(Defaultconn, DDlVendorGroup.SelectedValue, GlShopID, -1)
@@ -154,7 +153,7 @@ Public Class Reports_Frm_Report_Transfer_Receipt
             DDLDeptMaterial.Items.Clear()
             DDlMaterial.Items.Clear()
             If DDlGrpMaterial.SelectedIndex > -1 Then
-                Dim dt As New DataTable
+                Dim dt As DataTable
                 dt = ClsSql.SearchMaterialDept(Defaultconn, GlShopID, DDlGrpMaterial.SelectedValue)
                 ClsFunc.AddDataTableIntoCbo(dt, DDLDeptMaterial, "MaterialDeptName", "MaterialDeptID", 0, True, 0)
 
@@ -167,7 +166,7 @@ Public Class Reports_Frm_Report_Transfer_Receipt
     Sub AddMaterial()
         DDlMaterial.Items.Clear()
         If DDLDeptMaterial.SelectedIndex > -1 Then
-            Dim dt As New DataTable()
+            Dim dt As DataTable
             dt = ClsSql.SearchMaterials(Defaultconn, GlShopID, DDlGrpMaterial.SelectedValue, DDLDeptMaterial.SelectedValue)
             ClsFunc.AddDataTableIntoCbo(dt, DDlMaterial, "MaterialName", "MaterialID", 0, True, 0)
         End If
@@ -175,10 +174,9 @@ Public Class Reports_Frm_Report_Transfer_Receipt
     Sub PrepareShowData(ByVal SelectBtnSum As Boolean)
         Dim ds As New DataSet
         Dim Cls_Report As New InventoryReportClass.Cls_Report_Transfer_Receipt
-        Dim DateLastCost, DateLastCostAVG As String
+        Dim DateLastCost As String
         DateLastCost = "BillDate" & LblSession.Text
         Dim BillLastCost As String = "BillLastCost" & LblSession.Text
-        DateLastCostAVG = "BillAvg" & LblSession.Text
         Dim conn As New MySqlConnection
         Dim msg As String
         Try
@@ -237,7 +235,6 @@ Public Class Reports_Frm_Report_Transfer_Receipt
     End Sub
 
     Function Change_Connect(ByRef Conn As MySqlConnection, ByVal ProLevelID As String) As Boolean
-        Dim dt As New DataTable
         Dim DtBase As DataTable
         DtBase = ClsSql.Search_Ip_And_Base(Defaultconn, DDlProLevel.SelectedValue)
         If DtBase.Rows.Count > 0 Then
@@ -514,16 +511,14 @@ Public Class Reports_Frm_Report_Transfer_Receipt
             TxtEndDate.Attributes.Add("onfocus", "this.blur();")
             LblSession.Text = Session.SessionID
 
-            Dim dt As New DataTable
+            Dim dt As DataTable
             'AddProLevel
             dt = ClsSql.SearchProLevelID(Defaultconn, GlStaffID, -1)
             ClsFunc.AddDataTableIntoCbo(dt, DDlProLevel, "ProductLevelName", "ProductLevelID", -1, False, 0)
             'AddProLevel To
-            dt = New DataTable
             dt = ClsSql.SearchProLevelID(Defaultconn, GlStaffID, DDlProLevel.SelectedValue)
             ClsFunc.AddDataTableIntoCbo(dt, DDlToProLevel, "ProductLevelName", "ProductLevelID", -1, True, 1)
             'AddGroupmaterial
-            dt = New DataTable()
             dt = ClsSql.SearchMaterialGroup(Defaultconn, GlShopID)
             ClsFunc.AddDataTableIntoCbo(dt, DDlGrpMaterial, "MaterialGroupName", "MaterialGroupID", -1, True, 0)
 
@@ -533,7 +528,6 @@ Public Class Reports_Frm_Report_Transfer_Receipt
             AddMaterial()
 
             'AddVendorGroup
-            dt = New DataTable
             dt = AddVendorGroup()
             AddVendor()
             AddReportInventory()
@@ -718,11 +712,9 @@ Public Class Reports_Frm_Report_Transfer_Receipt
     Protected Sub DdlSelectReport_SelectedIndexChanged(sender As Object, e As EventArgs) Handles DdlSelectReport.SelectedIndexChanged
         Add_Report_By(CInt(DdlSelectReport.SelectedValue), CInt(Session("LangID")))
         If Session("Select_By") Is Nothing = False Then
-            Dim Found As Boolean = False
             For i As Integer = 0 To Me.DdlReportType.Items.Count - 1
                 If DdlReportType.Items(i).Value = Session("Select_By") Then
                     DdlReportType.SelectedIndex = i
-                    Found = True
                     Exit For
 
                 End If
@@ -737,7 +729,7 @@ Public Class Reports_Frm_Report_Transfer_Receipt
     End Sub
 
     Sub Search_Prolevel_To()
-        Dim dt As New DataTable
+        Dim dt As DataTable
         dt = ClsSql.SearchProLevelID(Defaultconn, GlStaffID, DDlProLevel.SelectedValue())
         ClsFunc.AddDataTableIntoCbo(dt, DDlToProLevel, "ProductLevelName", "ProductLevelID", -1, True, 1)
     End Sub
@@ -954,7 +946,7 @@ Public Class Reports_Frm_Report_Transfer_Receipt
 
     Sub SearchVendor()
         Try
-            Dim dt As New DataTable()
+            Dim dt As DataTable
 
             Dim SelectVendorGroupID As Integer = -1
             If DdlvendorGroup1.SelectedIndex > 0 Then
