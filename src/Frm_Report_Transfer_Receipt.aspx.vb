@@ -532,8 +532,8 @@ Public Class Reports_Frm_Report_Transfer_Receipt
             AddVendor()
             AddReportInventory()
             PrepareStatusReport(CInt(DdlSelectReport.SelectedValue))
-            TxtStartDate.Text = Date.Now.Day & "/" & CStr(Date.Now.Month) & "/" & Date.Now.ToString("yyyy", dateTimeInfo)
-            TxtEndDate.Text = "" & Date.Now.Day & "/" & CStr(Date.Now.Month) & "/" & Date.Now.ToString("yyyy", dateTimeInfo)
+            TxtStartDate.Text = Date.Now.Day & "/" & Date.Now.Month & "/" & Date.Now.ToString("yyyy", dateTimeInfo)
+            TxtEndDate.Text = Date.Now.Day & "/" & Date.Now.Month & "/" & Date.Now.ToString("yyyy", dateTimeInfo)
             LblId.Text = -1
 
             Add_Report_By(1, CInt(Session("LangID")))
