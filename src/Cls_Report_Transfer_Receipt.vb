@@ -90,7 +90,7 @@ Namespace InventoryReportClass
             ClsSql.GetTable(Conn, "DROP TEMPORARY TABLE IF EXISTS " & DateTable & ", " & CostTable)
             ClsSql.GetTable(Conn, "CREATE TEMPORARY TABLE " & DateTable & " SELECT DISTINCT dd.MaterialID, d.DocumentDate" & From & Where, Params)
             ClsSql.GetTable(Conn, "CREATE TEMPORARY TABLE " & CostTable & " SELECT t.MaterialID, t.DocumentDate, IFNULL((SELECT r.PricePerUnit FROM DocDetail r INNER JOIN Document rd ON rd.DocumentID = r.DocumentID" & _
-                " WHERE rd.DocumentTypeID = 2 AND r.MaterialID = t.MaterialID AND rd.DocumentDate <= t.DocumentDate ORDER BY rd.DocumentDate DESC, r.DocDetailID DESC LIMIT 1), 0) AS LastCost FROM " & DateTable & " t")
+                " WHERE rd.DocumentTypeID = @ReceiveTransfer AND r.MaterialID = t.MaterialID AND rd.DocumentDate <= t.DocumentDate ORDER BY rd.DocumentDate DESC, r.DocDetailID DESC LIMIT 1), 0) AS LastCost FROM " & DateTable & " t", "@ReceiveTransfer", CInt(Report_Document.ReceiveTransfer))
 
             Dim GroupBy As String = GroupField(ReportBy, ReportDoc)
             Dim OrderBy As String = If(GroupBy = "DocumentDate", "d.DocumentDate", GroupBy)
